@@ -29,8 +29,8 @@ Public Class frmDataEntry
                                              " cmdDE1", Nothing}, System.Drawing.Color.LightYellow, False)
 
         'Validation
-        XLib.RequiredField(Me, txtDE2, XLib.REQUIRED_TYPE.REQUIRE_MAX, "You must enter a LAST NAME!")
-        XLib.RequiredField(Me, txtDE7, XLib.REQUIRED_TYPE.REQUIRE_MIN, "This is a required field!")
+        XLib.RequiredField(Me, txtDE2, XLib.REQUIRED_TYPE.ReqString, "You must enter a LAST NAME!")
+        XLib.RequiredField(Me, txtDE7, XLib.REQUIRED_TYPE.ReqString, "This is a required field!")
 
         'Masked Edit
         XLib.MaskedEdit(Me, txtDE3, "(###) ###-#### X###")

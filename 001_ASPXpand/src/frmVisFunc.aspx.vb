@@ -56,16 +56,16 @@ Public Class frmVisFunc
         ' nothing checks it at compile time.
         SetupTabOrder(Me, New String() {"txtVF1", "txtVF2", "cmdVF1", "cmdVF2", "cmdVF3", "cmdVF4", "cmdVF5", "cmdVF6", "cmdVF7", "cmdVF8", "cmdVF9", "cmdVF10", "cmdVF11", "cmdVF12", "cmdVF13", "cmdVF14", "txtVF4", "txtVF5", Nothing}, System.Drawing.Color.LightYellow, False)
 
-        ToolTipScroll(Me, txtVF1, "This is a test of the scrolling tool-tip", System.Drawing.Color.Honeydew)
+        ToolTipScroll(Me, txtVF1, "This is a test of the scrolling tool-tip", System.Drawing.Color.Honeydew, System.Drawing.Color.Black)
 
-        ToolTipBottomScroll(Me, txtVF2, "<B>This is a bottom scrolling tool-tip!  You can even put HTML in the tool-tip!</B>", System.Drawing.Color.LightYellow)
+        ToolTipBottomScroll(Me, txtVF2, "<B>This is a bottom scrolling tool-tip!  You can even put HTML in the tool-tip!</B>", System.Drawing.Color.LightYellow, System.Drawing.Color.Black)
 
         SetupWordCount(Me, txtVF4, txtVF3, True, True)
 
         ' First load only, so postbacks from the buttons do not recentre the window or pull focus
         ' back to cmdVF1.
         If Not IsPostBack Then
-            MoveWindow_ParentOnly(Me, XLib.MOVE_TO.CENTER) 'MoveWindow_ParentOnly MUST be called first!
+            MoveWindow_ParentOnly(Me, XLib.MOVE_TO.CenterCenter) 'MoveWindow_ParentOnly MUST be called first!
 
             XLib.SetFocus(Me, cmdVF1, False)
         End If
@@ -156,7 +156,7 @@ Public Class frmVisFunc
 
     Private Sub cmdVF11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdVF11.Click
         ResizeWindow_ParentOnly(Me, 500, 540)
-        MoveWindow_ParentOnly(Me, XLib.MOVE_TO.TOP_LEFT)
+        MoveWindow_ParentOnly(Me, XLib.MOVE_TO.TopLeft)
 
         XLib.SetFocus(Me, cmdVF12, False)
     End Sub
