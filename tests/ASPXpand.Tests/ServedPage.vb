@@ -21,7 +21,7 @@ Public Class ServedPage
     ''' <summary>Posts the form back; sButton may be Nothing for a plain submit, aFields are name, value pairs.</summary>
     Public Function Click(ByVal sButton As String, ParamArray aFields() As String) As String
         Dim oForm As New Dictionary(Of String, String)
-        For Each oTag As Match In Regex.Matches(Html, "<input [^>]*>")
+        For Each oTag As Match In Regex.Matches(Html, "<input (?:[^>""]|""[^""]*"")*>")
             Dim sName As String = Attr(oTag.Value, "name")
             If sName IsNot Nothing AndAlso Attr(oTag.Value, "type") <> "submit" AndAlso Attr(oTag.Value, "disabled") Is Nothing Then
                 oForm(sName) = If(Attr(oTag.Value, "value"), "")
@@ -48,6 +48,6 @@ Public Class ServedPage
 
     ''' <summary>The tag of the element with this id.</summary>
     Public Function Tag(ByVal sId As String) As String
-        Return Regex.Match(Html, "<[a-z]+ [^>]*id=""" & sId & """[^>]*>").Value
+        Return Regex.Match(Html, "<[a-z]+ (?:[^>""]|""[^""]*"")*id=""" & sId & """(?:[^>""]|""[^""]*"")*>", RegexOptions.IgnoreCase).Value
     End Function
 End Class
