@@ -6,11 +6,13 @@ ROOT="$(cd "$(dirname "$0")" && pwd)"
 PORT="${PORT:-8080}"
 FCGI_PORT=$((PORT + 1))
 RUN="${RUN_DIR:-/tmp/backend-serve-$PORT}"
-dotnet build "$ROOT/001_ASPXpand/src/ASPXpand.vbproj" -nologo -v q
+for PROJECT in "$ROOT/001_ASPXpand/src/ASPXpand.vbproj" "$ROOT/003_WebEffects/src/WebEffects.csproj"; do
+    dotnet build "$PROJECT" -nologo -v q
+done
 mkdir -p "$RUN"
 LOCATIONS=""
 APPS=""
-for APP in ASPXpand:001_ASPXpand; do
+for APP in ASPXpand:001_ASPXpand WebEffects:003_WebEffects; do
     NAME="${APP%%:*}"; DIR="$ROOT/${APP#*:}/src/"
     APPS="$APPS,/$NAME:$DIR"
     LOCATIONS="$LOCATIONS
@@ -39,7 +41,7 @@ fastcgi-mono-server4 "/applications=${APPS#,}" /socket=tcp:127.0.0.1:$FCGI_PORT 
 FCGI_PID=$!
 trap 'kill $FCGI_PID $NGINX_PID 2>/dev/null' EXIT
 trap 'exit 0' INT TERM
-echo "Serving http://127.0.0.1:$PORT/ASPXpand/"
+echo "Serving http://127.0.0.1:$PORT/ASPXpand/ and http://127.0.0.1:$PORT/WebEffects/"
 nginx -c "$RUN/nginx.conf" &
 NGINX_PID=$!
 wait $NGINX_PID
