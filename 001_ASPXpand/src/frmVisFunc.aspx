@@ -21,7 +21,7 @@
 <asp:Button id="cmdVF13" runat="server" Text="Print" />
 <asp:Button id="cmdVF14" runat="server" Text="Set Focus" /><br />
 <asp:Button id="cmdVF7" runat="server" Text="Show Position" style="Z-INDEX: 105; LEFT: 24px; POSITION: absolute; TOP: 232px" />
-<div style="height: 40px"></div>
+<div style="height: 130px"></div>
 Type some words:<br />
 <asp:TextBox id="txtVF4" runat="server" TextMode="MultiLine" Rows="3" /><br />
 Count: <asp:TextBox id="txtVF3" runat="server" /><br />
