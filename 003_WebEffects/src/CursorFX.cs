@@ -52,7 +52,7 @@ namespace SYVITIX.WebEffects
             return "'" + cColor.R + "," + cColor.G + "," + cColor.B + "'";
         }
 
-        private static string Text(string sText)
+        internal static string Text(string sText)
         {
             return HttpUtility.JavaScriptStringEncode(sText, true);
         }

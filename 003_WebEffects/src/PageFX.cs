@@ -1,5 +1,4 @@
 using System.Drawing;
-using System.Web;
 using System.Web.UI;
 using SYVITIX.ASPXpand;
 
@@ -42,7 +41,7 @@ namespace SYVITIX.WebEffects
                 "\t}, nMilSecs);" +
                 "}";
             XLib.WriteJavaFunction(ref pgSender, sJava, "ST777");
-            XLib.WriteJava(ref pgSender, "jsScrollTitle777(" + HttpUtility.JavaScriptStringEncode(sText, true) + ", " + nMilSecs + ");", "PageFX777");
+            XLib.WriteJava(ref pgSender, "jsScrollTitle777(" + CursorFX.Text(sText) + ", " + nMilSecs + ");", "PageFX777");
         }
 
         /// <summary>The page background fades from cFrom to cTo over nSeconds.</summary>
