@@ -26,7 +26,7 @@ Public Class frmDataEntry
         ' list.
         XLib.SetupTabOrder(Me, New String() {"txtDE1", "txtDE2", "txtDE3", "txtDE4", "txtDE5", _
                                              "txtDE6", "cmbDE1", "txtDE7", "txtDE8", "cmbDE2", _
-                                             " cmdDE1", Nothing}, System.Drawing.Color.LightYellow, False)
+                                             "cmdDE1", Nothing}, System.Drawing.Color.LightYellow, False)
 
         'Validation
         XLib.RequiredField(Me, txtDE2, XLib.REQUIRED_TYPE.ReqString, "You must enter a LAST NAME!")

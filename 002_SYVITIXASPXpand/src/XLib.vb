@@ -145,9 +145,9 @@ Public Class XLib
         If nFirstDelim > 0 Then
             nSecondDelim = InStr(nFirstDelim + 1, sStyle, ";", CompareMethod.Text)
             If nSecondDelim = 0 Then
-                sRtn = Right(sStyle, Len(sStyle) - (nFirstDelim + Len(sKey)))
+                sRtn = Right(sStyle, Len(sStyle) - (nFirstDelim + Len(sKey)) + 1)
             Else
-                sRtn = Mid(sStyle, nFirstDelim + Len(sKey) + 1, nSecondDelim - (nFirstDelim + Len(sKey) + 1))
+                sRtn = Mid(sStyle, nFirstDelim + Len(sKey), nSecondDelim - (nFirstDelim + Len(sKey)))
             End If
         End If
 
@@ -206,7 +206,7 @@ Public Class XLib
         DemoMark(pgSender)
         Dim sJava As New StringBuilder
         Dim sCDJ As String
-        sCDJ = IIf(sMsg <> "", "alert('" & sMsg & "'); ", "") + _
+        sCDJ = IIf(sMsg <> "", "alert('" & JavaSafeString(sMsg) & "'); ", "") + _
             IIf(sExtraJava <> "", sExtraJava, "") + _
             "self.close();"
         WriteJava(pgSender, sCDJ, "Closing")
@@ -395,6 +395,7 @@ Public Class XLib
         Dim frmHTML As HtmlForm
 
         DemoMark(pgSender)
+        sMsg = JavaSafeString(sMsg)
         MsgFader_WriteJava(pgSender)
         GetFormFromPage(pgSender, frmHTML)
         If frmHTML.FindControl("MsgFader777") Is Nothing Then
@@ -488,6 +489,7 @@ Public Class XLib
 
         Dim sStyle As String
         DemoMark(pgSender)
+        sToolTip = JavaSafeString(sToolTip)
         If nOpacity > 100 Then nOpacity = 100
         If nOpacity < 0 Then nOpacity = 0
         sStyle = "position:absolute; top:0px; left:0px; z-index:2800; width:200; visibility:hidden; font: " & nFontSize & " " & _
@@ -587,6 +589,7 @@ Public Class XLib
         Dim sStyle As String
 
         DemoMark(pgSender)
+        sToolTip = JavaSafeString(sToolTip)
         ToolTipBottom_WriteJava(pgSender)
         GetFormFromPage(pgSender, frmHTML)
         If frmHTML.FindControl("tooltipB777") Is Nothing Then
@@ -705,6 +708,7 @@ Public Class XLib
         Dim sStyle As String
 
         DemoMark(pgSender)
+        sToolTip = JavaSafeString(sToolTip)
         ToolTipTopRight_WriteJava(pgSender)
         GetFormFromPage(pgSender, frmHTML)
         If frmHTML.FindControl("tooltipTopRight777") Is Nothing Then
@@ -883,7 +887,7 @@ Public Class XLib
         Dim sJScript As String
         sJScript = "mailto:" & JavaSafeString(sEMail) & _
             IIf(Trim(JavaSafeString(sSubj)) = "", "", "?subject=" & JavaSafeString(sSubj)) & _
-            IIf(Trim(JavaSafeString(sBody)) = "", "", "?&body=" & JavaSafeString(sBody))
+            IIf(Trim(JavaSafeString(sBody)) = "", "", IIf(Trim(JavaSafeString(sSubj)) = "", "?", "&") & "body=" & JavaSafeString(sBody))
         Call OpenWindow(pgSender, sJScript, 50, 50, False, "oEMWind", True)
     End Sub
 #End Region
@@ -1146,14 +1150,14 @@ Public Class XLib
             If oTxt.Attributes.Item("onKeyUp") Is Nothing Then
                 oTxt.Attributes.Add("onKeyUp", _
                     "jsCountWordChar777 (this, this.form." & oTxt2.ID & _
-                    ", '" & sShowWords & "', " & sShowChars & ");")
+                    ", " & sShowWords & ", " & sShowChars & ");")
             Else
                 oTxt.Attributes.Add("onKeyUp", oTxt.Attributes.Item("onKeyUp").ToString & _
                     "jsCountWordChar777 (this, this.form." & oTxt2.ID & _
-                    ", '" & sShowWords & "', " & sShowChars & ");")
+                    ", " & sShowWords & ", " & sShowChars & ");")
             End If
             WriteJava(pgSender, "jsCountWordChar777 (document.getElementById('" & oTxt.ID & "'), " & _
-                "document.getElementById('" & oTxt2.ID & "'), '" & sShowWords & "', " & sShowChars & ");", _
+                "document.getElementById('" & oTxt2.ID & "'), " & sShowWords & ", " & sShowChars & ");", _
                 "WordCharCount")
         End If
     End Sub
@@ -1533,6 +1537,7 @@ Public Class XLib
         aDisp.Sort()
         For nCnt = 0 To aDisp.Count - 1
             aValu.Add(oCmb.Items.FindByText(aDisp(nCnt)).Value)
+            oCmb.Items.Remove(oCmb.Items.FindByText(aDisp(nCnt)))
         Next nCnt
         oCmb.Items.Clear()
         For nCnt = IIf(bDesc, aDisp.Count - 1, 0) To IIf(bDesc, 0, aDisp.Count - 1) Step nS
@@ -1555,6 +1560,7 @@ Public Class XLib
         aDisp.Sort()
         For nCnt = 0 To aDisp.Count - 1
             aValu.Add(oLst.Items.FindByText(aDisp(nCnt)).Value)
+            oLst.Items.Remove(oLst.Items.FindByText(aDisp(nCnt)))
         Next nCnt
         oLst.Items.Clear()
         For nCnt = IIf(bDesc, aDisp.Count - 1, 0) To IIf(bDesc, 0, aDisp.Count - 1) Step nS
@@ -1694,7 +1700,7 @@ Public Class XLib
             "function jsCheckCapsLock777( e ) {" & _
             vbTab & "var nKeyCode=0;" & _
             vbTab & "var bShiftKey=false;" & _
-            vbTab & "var sMsg='" & sMsg & "';" & _
+            vbTab & "var sMsg='" & JavaSafeString(sMsg) & "';" & _
             vbTab & "if ( document.all ) {" & _
             vbTab & vbTab & "nKeyCode = e.keyCode;" & _
             vbTab & vbTab & "bShiftKey = e.shiftKey;"

@@ -62,7 +62,7 @@ Public Class DemoPageTests
         Assert.Contains("color: Black; background-color: Honeydew;", oPage.Html)
         Assert.Contains("jsShowTipB777('<marquee><B>This is a bottom scrolling tool-tip!", ServedPage.Attr(oPage.Tag("txtVF2"), "onMouseover"))
         Assert.Contains("color:Black;background-color:LightYellow;", oPage.Tag("tooltipB777").Replace(" ", ""))
-        Assert.Contains("jsCountWordChar777 (document.getElementById('txtVF4'), document.getElementById('txtVF3'), 'true', true);", oPage.Html)
+        Assert.Contains("jsCountWordChar777 (document.getElementById('txtVF4'), document.getElementById('txtVF3'), true, true);", oPage.Html)
         Assert.Contains("jsMvW777(5);", oPage.Html)
         Assert.Contains("document.getElementById('cmdVF1').focus();", oPage.Html)
         Assert.Contains("document.onmousedown = jsNRC777;", oPage.Html)

@@ -1,9 +1,15 @@
 Imports System.Data
+Imports System.Drawing
+Imports System.IO
+Imports System.Net
+Imports System.Web
+Imports System.Web.UI
+Imports System.Web.UI.HtmlControls
 Imports System.Web.UI.WebControls
 Imports SYVITIX.ASPXpand
 Imports Xunit
 
-''' <summary>XLib calls that no page makes, on controls and data.</summary>
+''' <summary>XLib calls and texts that no page makes, on controls, data and a page run here.</summary>
 Public Class XLibTests
     <Fact>
     Public Sub SortComboBoxAndListBoxKeepTheValuesInBothOrders()
@@ -39,6 +45,47 @@ Public Class XLibTests
         Assert.Equal("Dallas", dtbResult.Rows(0)("Name"))
         Assert.Equal("Austin", dtbResult.Rows(1)("Name"))
         Assert.Equal(3, dtbCities.Rows.Count)
+    End Sub
+
+    ''' <summary>A page run in this process: Form1 holds txtTip, and the test's calls run at its load.</summary>
+    Private Class LoadedPage
+        Inherits Page
+        Private ReadOnly oCalls As Action(Of Page, TextBox)
+
+        Private Sub New(ByVal oCalls As Action(Of Page, TextBox))
+            Me.oCalls = oCalls
+        End Sub
+
+        Protected Overrides Sub OnInit(ByVal e As EventArgs)
+            Controls.Add(New HtmlForm With {.ID = "Form1"})
+            Controls(0).Controls.Add(New TextBox With {.ID = "txtTip"})
+        End Sub
+
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+            oCalls(Me, FindControl("txtTip"))
+        End Sub
+
+        ' Left out: it reads the browser's capabilities, which a request made here does not carry.
+        Protected Overrides Sub OnPreRenderComplete(ByVal e As EventArgs)
+        End Sub
+
+        Public Shared Function Html(ByVal oCalls As Action(Of Page, TextBox)) As String
+            Dim oOut As New StringWriter
+            CType(New LoadedPage(oCalls), IHttpHandler).ProcessRequest(
+                New HttpContext(New HttpRequest("Tip.aspx", "http://127.0.0.1/Tip.aspx", ""), New HttpResponse(oOut)))
+            Return WebUtility.HtmlDecode(oOut.ToString)
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub ClosePageAndToolTipKeepTheirScriptWholeWhenTheTextHasAnApostrophe()
+        Dim sHtml As String = LoadedPage.Html(Sub(oPage, txtTip)
+                                                  XLib.ToolTip(oPage, txtTip, "It's a tip", Color.White, Color.Black)
+                                                  XLib.ClosePage(oPage, "Don't go")
+                                              End Sub)
+        Assert.Contains("jsShowTip777('Its a tip');", sHtml)
+        Assert.Contains("<script language='javascript'>alert('Dont go'); self.close();</script>", sHtml)
+        Assert.Contains("ASPXpand - Evaluation Version", sHtml)
     End Sub
 
     <Fact>
