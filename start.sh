@@ -6,14 +6,14 @@ ROOT="$(cd "$(dirname "$0")" && pwd)"
 PORT="${PORT:-8080}"
 FCGI_PORT=$((PORT + 1))
 RUN="${RUN_DIR:-/tmp/backend-serve-$PORT}"
-for PROJECT in "$ROOT/001_ASPXpand/src/ASPXpand.vbproj" "$ROOT/003_WebEffects/src/WebEffects.csproj"; do
+for PROJECT in "$ROOT/src/ASPXpand/ASPXpand.vbproj" "$ROOT/src/WebEffects/WebEffects.csproj"; do
     dotnet build "$PROJECT" -nologo -v q
 done
 mkdir -p "$RUN"
 LOCATIONS=""
 APPS=""
-for APP in ASPXpand:001_ASPXpand WebEffects:003_WebEffects; do
-    NAME="${APP%%:*}"; DIR="$ROOT/${APP#*:}/src/"
+for NAME in ASPXpand WebEffects; do
+    DIR="$ROOT/src/$NAME/"
     APPS="$APPS,/$NAME:$DIR"
     LOCATIONS="$LOCATIONS
     location /$NAME/ { alias $DIR; fastcgi_pass 127.0.0.1:$FCGI_PORT; include /etc/nginx/fastcgi_params;

@@ -134,12 +134,12 @@ Public Class DemoPageTests
     <Fact>
     Public Sub ForceDownloadSendsTheZipByteForByte()
         Dim oDir As DirectoryInfo = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until Directory.Exists(Path.Combine(oDir.FullName, "001_ASPXpand"))
+        Do Until Directory.Exists(Path.Combine(oDir.FullName, "src", "ASPXpand"))
             oDir = oDir.Parent
         Loop
         Dim oPage As New ServedPage("/ASPXpand/")
         Dim oResponse = oPage.Client.GetAsync(ServedPage.Root & "/ASPXpand/frmForceDownload.aspx").Result
-        Assert.Equal(File.ReadAllBytes(Path.Combine(oDir.FullName, "001_ASPXpand", "src", "TopSecret.zip")), oResponse.Content.ReadAsByteArrayAsync().Result)
+        Assert.Equal(File.ReadAllBytes(Path.Combine(oDir.FullName, "src", "ASPXpand", "TopSecret.zip")), oResponse.Content.ReadAsByteArrayAsync().Result)
         Assert.Contains("filename = TopSecret.zip", oResponse.Content.Headers.ToString())
     End Sub
 
