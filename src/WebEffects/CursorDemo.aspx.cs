@@ -20,7 +20,6 @@ namespace WebEffects
 
         /// <summary>
         /// The setters here are locked on the page instance (MethodImplOptions.Synchronized).
-        /// Setters without events keep the same shape as the button setters.
         /// </summary>
         protected virtual global::System.Web.UI.WebControls.RadioButtonList optCD1
         {
@@ -31,13 +30,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_optCD1 != null)
-                {
-                }
                 _optCD1 = value;
-                if (_optCD1 != null)
-                {
-                }
             }
         }
 
@@ -132,13 +125,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_imgLogo != null)
-                {
-                }
                 _imgLogo = value;
-                if (_imgLogo != null)
-                {
-                }
             }
         }
 

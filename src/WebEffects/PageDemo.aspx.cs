@@ -163,13 +163,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_optPD1 != null)
-                {
-                }
                 _optPD1 = value;
-                if (_optPD1 != null)
-                {
-                }
             }
         }
 
@@ -187,13 +181,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_imgLogo != null)
-                {
-                }
                 _imgLogo = value;
-                if (_imgLogo != null)
-                {
-                }
             }
         }
     }

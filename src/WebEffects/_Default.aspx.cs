@@ -94,13 +94,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblHead1 != null)
-                {
-                }
                 _lblHead1 = value;
-                if (_lblHead1 != null)
-                {
-                }
             }
         }
 
@@ -115,13 +109,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef1 != null)
-                {
-                }
                 _lblDef1 = value;
-                if (_lblDef1 != null)
-                {
-                }
             }
         }
 
@@ -143,13 +131,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblInfo != null)
-                {
-                }
                 _lblInfo = value;
-                if (_lblInfo != null)
-                {
-                }
             }
         }
 
@@ -186,13 +168,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef2 != null)
-                {
-                }
                 _lblDef2 = value;
-                if (_lblDef2 != null)
-                {
-                }
             }
         }
 
@@ -207,13 +183,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef3 != null)
-                {
-                }
                 _lblDef3 = value;
-                if (_lblDef3 != null)
-                {
-                }
             }
         }
 
@@ -228,13 +198,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef4 != null)
-                {
-                }
                 _lblDef4 = value;
-                if (_lblDef4 != null)
-                {
-                }
             }
         }
 
@@ -251,13 +215,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblHead2 != null)
-                {
-                }
                 _lblHead2 = value;
-                if (_lblHead2 != null)
-                {
-                }
             }
         }
 
@@ -272,13 +230,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_imgLogo != null)
-                {
-                }
                 _imgLogo = value;
-                if (_imgLogo != null)
-                {
-                }
             }
         }
 
@@ -293,13 +245,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef5 != null)
-                {
-                }
                 _lblDef5 = value;
-                if (_lblDef5 != null)
-                {
-                }
             }
         }
 
@@ -314,13 +260,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef6 != null)
-                {
-                }
                 _lblDef6 = value;
-                if (_lblDef6 != null)
-                {
-                }
             }
         }
 
@@ -335,13 +275,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef7 != null)
-                {
-                }
                 _lblDef7 = value;
-                if (_lblDef7 != null)
-                {
-                }
             }
         }
 
@@ -356,13 +290,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef15 != null)
-                {
-                }
                 _lblDef15 = value;
-                if (_lblDef15 != null)
-                {
-                }
             }
         }
 
@@ -377,13 +305,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef8 != null)
-                {
-                }
                 _lblDef8 = value;
-                if (_lblDef8 != null)
-                {
-                }
             }
         }
 
@@ -398,13 +320,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef9 != null)
-                {
-                }
                 _lblDef9 = value;
-                if (_lblDef9 != null)
-                {
-                }
             }
         }
 
@@ -419,13 +335,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef14 != null)
-                {
-                }
                 _lblDef14 = value;
-                if (_lblDef14 != null)
-                {
-                }
             }
         }
 
@@ -440,13 +350,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef10 != null)
-                {
-                }
                 _lblDef10 = value;
-                if (_lblDef10 != null)
-                {
-                }
             }
         }
 
@@ -461,13 +365,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef11 != null)
-                {
-                }
                 _lblDef11 = value;
-                if (_lblDef11 != null)
-                {
-                }
             }
         }
 
@@ -482,13 +380,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef12 != null)
-                {
-                }
                 _lblDef12 = value;
-                if (_lblDef12 != null)
-                {
-                }
             }
         }
 
@@ -503,13 +395,7 @@ namespace WebEffects
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (_lblDef13 != null)
-                {
-                }
                 _lblDef13 = value;
-                if (_lblDef13 != null)
-                {
-                }
             }
         }
 
