@@ -139,7 +139,9 @@ namespace WebEffects
         {
             // Put user code to initialize the page here
             var selection = optCD1.SelectedItem.Text;
-            System.Web.UI.Page page;
+            // A ref argument needs an assignable variable, and 'this' is not one, so the page
+            // goes through a local for every CursorFX and XLib call.
+            System.Web.UI.Page page = this;
             Color color;
             Color color2;
             Color color3;
@@ -148,99 +150,62 @@ namespace WebEffects
             // cursor effect is rendered.
             if (string.CompareOrdinal(selection, "Cross Hairs") == 0)
             {
-                // A ref argument needs an assignable variable, and 'this' is not one, so the page
-                // goes through a local. The same applies before every CursorFX and XLib call.
-                page = this;
                 color = Color.Blue;
                 // The colour is also passed by ref, so it must be stored in a local first;
                 // Color.Blue itself cannot be passed that way.
                 CursorFX.CrossHairs(ref page, ref color, true, 3);
             }
-            else
+            else if (string.CompareOrdinal(selection, "Rotating Arrows") == 0)
             {
-                if (string.CompareOrdinal(selection, "Rotating Arrows") == 0)
-                {
-                    page = this;
-                    CursorFX.RotatingArrows(ref page, 60, false);
-                }
-                else
-                {
-                    if (string.CompareOrdinal(selection, "Spring Ball") == 0)
-                    {
-                        page = this;
-                        color = Color.Maroon;
-                        // The one-character string is the glyph the ball is drawn with. Its size
-                        // of 48 is much larger than the 14 used in the text variant below.
-                        CursorFX.SpringBall(ref page, ref color, "·", 48, "Times New Roman");
-                    }
-                    else
-                    {
-                        if (string.CompareOrdinal(selection, "Spring Ball (with text)") == 0)
-                        {
-                            page = this;
-                            color = Color.Teal;
-                            CursorFX.SpringBall(ref page, ref color, "ASPXpand", 14, "Verdana,Tahoma");
-                        }
-                        else
-                        {
-                            if (string.CompareOrdinal(selection, "Text Circle") == 0)
-                            {
-                                page = this;
-                                color = Color.Firebrick;
-                                CursorFX.TextCircle(ref page, " www.effects-demo.example ", ref color, 2, "Verdana,Tahoma", 1, false, 3);
-                            }
-                            else
-                            {
-                                if (string.CompareOrdinal(selection, "Text Circle Perspective") == 0)
-                                {
-                                    page = this;
-                                    color = Color.Firebrick;
-                                    CursorFX.TextCirclePerspec(ref page, " www.effects-demo.example ", ref color, 3, "Verdana,Tahoma");
-                                }
-                                else
-                                {
-                                    if (string.CompareOrdinal(selection, "Text Tail") == 0)
-                                    {
-                                        page = this;
-                                        color = Color.Teal;
-                                        // The cursor helpers take their numeric arguments by
-                                        // position, so each one must match the parameter order of
-                                        // its own CursorFX method.
-                                        CursorFX.TextTail(ref page, "www.effects-demo.example", ref color, 3, "Verdana,Tahoma", 2, 0);
-                                    }
-                                    else
-                                    {
-                                        if (string.CompareOrdinal(selection, "Three Comets") == 0)
-                                        {
-                                            page = this;
-                                            color = Color.Purple;
-                                            color2 = Color.DarkBlue;
-                                            color3 = Color.Blue;
-                                            CursorFX.ThreeComets(ref page, ref color, ref color2, ref color3);
-                                        }
-                                        else
-                                        {
-                                            // An unmatched selection falls through every branch,
-                                            // and the page renders without a cursor effect.
-                                            if (string.CompareOrdinal(selection, "Wild Fire") == 0)
-                                            {
-                                                page = this;
-                                                color3 = Color.Orange;
-                                                CursorFX.WildFire(ref page, ref color3);
-                                            }
-                                        }
-                                    }
-                                }
-                            }
-                        }
-                    }
-                }
+                CursorFX.RotatingArrows(ref page, 60, false);
             }
+            else if (string.CompareOrdinal(selection, "Spring Ball") == 0)
+            {
+                color = Color.Maroon;
+                // The one-character string is the glyph the ball is drawn with. Its size of 48 is
+                // much larger than the 14 used in the text variant below.
+                CursorFX.SpringBall(ref page, ref color, "·", 48, "Times New Roman");
+            }
+            else if (string.CompareOrdinal(selection, "Spring Ball (with text)") == 0)
+            {
+                color = Color.Teal;
+                CursorFX.SpringBall(ref page, ref color, "ASPXpand", 14, "Verdana,Tahoma");
+            }
+            else if (string.CompareOrdinal(selection, "Text Circle") == 0)
+            {
+                color = Color.Firebrick;
+                CursorFX.TextCircle(ref page, " www.effects-demo.example ", ref color, 2, "Verdana,Tahoma", 1, false, 3);
+            }
+            else if (string.CompareOrdinal(selection, "Text Circle Perspective") == 0)
+            {
+                color = Color.Firebrick;
+                CursorFX.TextCirclePerspec(ref page, " www.effects-demo.example ", ref color, 3, "Verdana,Tahoma");
+            }
+            else if (string.CompareOrdinal(selection, "Text Tail") == 0)
+            {
+                color = Color.Teal;
+                // The cursor helpers take their numeric arguments by position, so each one must
+                // match the parameter order of its own CursorFX method.
+                CursorFX.TextTail(ref page, "www.effects-demo.example", ref color, 3, "Verdana,Tahoma", 2, 0);
+            }
+            else if (string.CompareOrdinal(selection, "Three Comets") == 0)
+            {
+                color = Color.Purple;
+                color2 = Color.DarkBlue;
+                color3 = Color.Blue;
+                CursorFX.ThreeComets(ref page, ref color, ref color2, ref color3);
+            }
+            else if (string.CompareOrdinal(selection, "Wild Fire") == 0)
+            {
+                color3 = Color.Orange;
+                CursorFX.WildFire(ref page, ref color3);
+            }
+            // An unmatched selection falls through every branch, and the page renders without a
+            // cursor effect.
 
 
             // This runs after the effect branch, whatever was selected, so right-click blocking
             // applies to every render of this page.
-            page = this;
             XLib.NoRightClick(ref page, "This function is not allowed.");
         }
         
