@@ -43,28 +43,24 @@ namespace WebEffects
         private void Page_Load(object sender, System.EventArgs e)
         {
             var selection = optPD1.SelectedItem.Text;
-            System.Web.UI.Page page;
+            System.Web.UI.Page page = this;
             System.Drawing.Color color;
             System.Drawing.Color color2;
             if (string.CompareOrdinal(selection, "Fade In") == 0)
             {
-                page = this;
                 PageFX.FadeIn(ref page, 2);
             }
             else if (string.CompareOrdinal(selection, "Scrolling Title") == 0)
             {
-                page = this;
                 PageFX.ScrollingTitle(ref page, "Web Effects: Page Demo ... ", 150);
             }
             else if (string.CompareOrdinal(selection, "Background Fade") == 0)
             {
-                page = this;
                 color = System.Drawing.Color.White;
                 color2 = System.Drawing.Color.LightSteelBlue;
                 PageFX.BackgroundFade(ref page, ref color, ref color2, 3);
             }
 
-            page = this;
             XLib.NoRightClick(ref page, "This function is not allowed.");
         }
 

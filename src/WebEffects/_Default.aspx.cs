@@ -145,17 +145,12 @@ namespace WebEffects
             XLib.NoRightClick(ref page, "This function is not allowed.");
             if (!IsPostBack)
             {
-                page = this;
                 // BlinkControl takes a Control by ref, and a property cannot be passed by ref, so
                 // the label is copied into a local of the parameter's type.
                 System.Web.UI.Control lblInfoTemp = lblInfo;
 
                 // The label blinks with Color.OldLace, and 3 is passed as the final argument.
                 XLib.BlinkControl(ref page, ref lblInfoTemp, Color.OldLace, 3);
-
-                // Writes the possibly replaced reference back. The cast throws
-                // InvalidCastException if BlinkControl stores anything that is not a Label.
-                lblInfo = (Label)lblInfoTemp;
             }
         }
 
