@@ -58,7 +58,7 @@ Public Class frmDataEntry
     End Sub
 
     Private Sub cmdDE1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDE1.Click
-        Dim E1 As Date
+        Dim dtBirth As Date
         Dim strErrMsg As String
         Dim ctrlFocus As WebControl
         ' VB strings have no escapes, so this is a backslash and an n, not a real line break.
@@ -79,7 +79,7 @@ Public Class frmDataEntry
         Try
             ' CDate throws on empty text or text it cannot parse in the current culture, and that
             ' lands in the Catch below.
-            E1 = CDate(txtDE4.Text)
+            dtBirth = CDate(txtDE4.Text)
         Catch
             strErrMsg &= CR & "Invalid Date of Birth"
             If ctrlFocus Is Nothing Then ctrlFocus = txtDE4
