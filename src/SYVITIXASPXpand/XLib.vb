@@ -204,7 +204,6 @@ Public Class XLib
     Public Shared Sub ClosePage(ByRef pgSender As Page, Optional ByVal sMsg As String = "", _
         Optional ByVal sExtraJava As String = "")
         DemoMark(pgSender)
-        Dim sJava As New StringBuilder
         Dim sCDJ As String
         sCDJ = IIf(sMsg <> "", "alert('" & JavaSafeString(sMsg) & "'); ", "") + _
             IIf(sExtraJava <> "", sExtraJava, "") + _
@@ -518,7 +517,6 @@ Public Class XLib
     End Function
 
     Private Shared Sub ToolTip_WriteJava(ByRef pgSender As Page, ByVal sStyle As String)
-        Dim sJava As New StringBuilder
         Dim oJavBlk As String
 
         oJavBlk = ("var sObj = '<DIV id=" & Chr(34) & "tooltip777" & Chr(34) & _
@@ -742,7 +740,6 @@ Public Class XLib
         oDiv = Nothing
     End Function
     Private Shared Sub ToolTipTopRight_WriteJava(ByRef pgSender As Page)
-        Dim sJava As New StringBuilder
         Dim oJavBlk As String
 
         oJavBlk = _
@@ -1485,7 +1482,6 @@ Public Class XLib
         Dim sCtl As String = oCtl.ID
         If Len(sCtl) > 0 Then
             Dim sJava As String
-            Dim sb As New StringBuilder
             sJava = "document.getElementById('" & sCtl & "').focus();" + _
                 IIf(bSel, " document.getElementById('" & sCtl & "').select()", "")
             WriteJava(pgSender, sJava, "SetFocus")
@@ -1511,7 +1507,6 @@ Public Class XLib
         Dim sCtl As String = oCtl.ID
         If Len(sCtl) > 0 Then
             Dim sJava As String
-            Dim sb As New StringBuilder
             sUErr = IIf(sUErr = "", Right(sCtl, Len(sCtl) - 3) & " must have a value.", sUErr)
             sUErr = JavaSafeString(sUErr)
             sJava = "alert('" & sUErr & "');"
